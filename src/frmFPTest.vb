@@ -5,7 +5,7 @@ Imports RENSAFENDisplayForm
 
 Public Class frmFPTest
 
-    Private m_sPath As String = IO.Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase) & "\"
+    Private m_sPath As String = IO.Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly.Location) & "\"
     ''' <summary>
     ''' Every file name in this form starts from this base. Write reads FPTest.bmp and saves
     ''' FPTest.bmp.tmpl, and Verify reads both, so those two buttons only see a capture saved under

@@ -1,0 +1,7 @@
+Public Class clsIFImportUI
+
+    Public Enum RENSAFENImageType
+        RENSAFENImageType_Bitmap
+    End Enum
+
+End Class
