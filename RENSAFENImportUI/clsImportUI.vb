@@ -34,7 +34,8 @@ Public Class clsImportUI
         Dim btnCancel As New Button
 
         frmCapture.Text = "Capture " & Finger
-        frmCapture.ClientSize = New Size(240, 300)
+        frmCapture.ClientSize = New Size(260, 300)
+        frmCapture.StartPosition = FormStartPosition.CenterScreen
         lblStatus.Dock = DockStyle.Top
         lblStatus.Height = 40
         picPrint.Dock = DockStyle.Fill
@@ -59,16 +60,15 @@ Public Class clsImportUI
         On Error GoTo PROC_ERR
 
         Dim yaImage() As Byte = Nothing
+        Dim sPrompt As String = "Place your finger on the sensor"
 
+        If DisplayType = RENSAFENImportType.RENSAFENImportType_UniImport Then
+            sPrompt = "Place the item on the sensor"
+        End If
         btnOK.Enabled = False
         picPrint.Image = Nothing
-        If DisplayType = RENSAFENImportType.RENSAFENImportType_UniImport Then
-            lblStatus.Text = "Place the item on the sensor."
-        Else
-            lblStatus.Text = "Place your finger on the sensor."
-        End If
         If m_oScanner.Capture(Finger, yaImage) <> 0 Then
-            lblStatus.Text = m_oScanner.LastError() & ". Press Scan to try again."
+            lblStatus.Text = m_oScanner.LastError() & ". " & sPrompt & " and press Scan."
             Exit Sub
         End If
         picPrint.Image = Image.FromStream(New IO.MemoryStream(yaImage))
