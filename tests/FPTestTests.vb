@@ -28,6 +28,13 @@ Public Class FPTestTests
         End Using
     End Sub
 
+    ' A different print on the sensor for each finger.
+    Private Sub MakeTenPrints()
+        For i = 0 To 9
+            MakePrint(m_sSensor & "/" & m_sFingers(i) & ".bmp", 15 * i, 100)
+        Next
+    End Sub
+
     <Fact>
     Sub StartPlacesNineButtonsInsideTheWindowApart()
         Drive(Sub(frm)
@@ -73,9 +80,7 @@ Public Class FPTestTests
 
     <Fact>
     Sub TakeTenPrintsSavesEachFingerUnderTheId()
-        For i = 0 To 9
-            MakePrint(m_sSensor & "/" & m_sFingers(i) & ".bmp", 15 * i, 100)
-        Next
+        MakeTenPrints()
         Dim oSeen = Drive(Sub(frm) Click(frm, "btnTenPrint"), {"T1_"}.Concat(Enumerable.Repeat("OK", 10)).ToArray())
         For i = 0 To 9
             Assert.StartsWith("Capture " & m_sFingers(i), oSeen(i + 1))
@@ -85,9 +90,7 @@ Public Class FPTestTests
 
     <Fact>
     Sub TakeTenPrintsCancelKeepsTheEarlierFiles()
-        For i = 0 To 9
-            MakePrint(m_sSensor & "/" & m_sFingers(i) & ".bmp", 15 * i, 100)
-        Next
+        MakeTenPrints()
         Drive(Sub(frm) Click(frm, "btnTenPrint"), "T2_", "OK", "OK", "Cancel")
         Assert.Equal({"T2_RI.bmp", "T2_RT.bmp"}, IO.Directory.GetFiles(m_sDir, "T2_*").Select(Function(s) IO.Path.GetFileName(s)).OrderBy(Function(s) s))
     End Sub
