@@ -218,11 +218,11 @@ PROC_ERR:
         ' The input panel is enabled only while the file name is typed.
         InputPanel1.Enabled = True
         sFileName = InputBox("Enter filename: ", Me.Text, sFileName)
+        InputPanel1.Enabled = False
         ' InputBox returns an empty string on Cancel, so an empty name skips the save.
         If sFileName = "" Then
             Exit Sub
         End If
-        InputPanel1.Enabled = False
 
         ' File.Create overwrites an existing file of the same name.
         fImageFile = System.IO.File.Create(sFileName)
@@ -232,6 +232,7 @@ PROC_ERR:
 Exit Sub
 
 PROC_ERR:
+        If fImageFile IsNot Nothing Then fImageFile.Close()
         MsgBox("FPTest.btnImport_Click: " & Err.Number & " - " & Err.Description, MsgBoxStyle.OkOnly, Me.Text)
 
 
@@ -406,6 +407,7 @@ PROC_ERR:
         Exit Sub
 
 PROC_ERR:
+        If fImageFile IsNot Nothing Then fImageFile.Close()
         MsgBox("FPTest.btnTenPrint_Click: " & Err.Number & " - " & Err.Description, MsgBoxStyle.OkOnly, Me.Text)
 
     End Sub
@@ -487,10 +489,10 @@ PROC_ERR:
 
         InputPanel1.Enabled = True
         sFileName = InputBox("Enter filename: ", Me.Text, sFileName)
+        InputPanel1.Enabled = False
         If sFileName = "" Then
             Exit Sub
         End If
-        InputPanel1.Enabled = False
 
         fImageFile = System.IO.File.Create(sFileName)
         fImageFile.Write(yaImageData, 0, yaImageData.Length)
@@ -499,6 +501,7 @@ PROC_ERR:
 Exit Sub
 
 PROC_ERR:
+        If fImageFile IsNot Nothing Then fImageFile.Close()
         MsgBox("FPTest.btnImage_Click: " & Err.Number & " - " & Err.Description, MsgBoxStyle.OkOnly, Me.Text)
 
 

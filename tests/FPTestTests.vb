@@ -35,6 +35,17 @@ Public Class FPTestTests
         Next
     End Sub
 
+    Private Shared Function InputPanelEnabled(ByVal frm As Form) As Boolean
+        Return frm.GetType().GetProperty("InputPanel1", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(frm).Enabled
+    End Function
+
+    ' /dev/full takes no data, as a full storage card. After the failed write it must be closed
+    ' again, so it can be opened unshared.
+    Private Shared Sub AssertFullCardReleased(ByVal sError As String)
+        Assert.Contains("Disk full", sError)
+        IO.File.Open("/dev/full", IO.FileMode.Open, IO.FileAccess.Write, IO.FileShare.None).Close()
+    End Sub
+
     <Fact>
     Sub StartPlacesNineButtonsInsideTheWindowApart()
         Drive(Sub(frm)
@@ -73,9 +84,12 @@ Public Class FPTestTests
         Dim oSeen = Drive(Sub(frm)
                               Click(frm, "btnImport")
                               Click(frm, "btnImport")
-                          End Sub, "Cancel", "OK", "")
-        Assert.Equal(3, oSeen.Count)
+                              Assert.False(InputPanelEnabled(frm))
+                              Click(frm, "btnImport")
+                          End Sub, "Cancel", "OK", "", "OK", "/dev/full")
+        Assert.Equal(6, oSeen.Count)
         Assert.Empty(IO.Directory.GetFiles(m_sDir, "*.bmp"))
+        AssertFullCardReleased(oSeen(5))
     End Sub
 
     <Fact>
@@ -93,12 +107,20 @@ Public Class FPTestTests
         MakeTenPrints()
         Drive(Sub(frm) Click(frm, "btnTenPrint"), "T2_", "OK", "OK", "Cancel")
         Assert.Equal({"T2_RI.bmp", "T2_RT.bmp"}, IO.Directory.GetFiles(m_sDir, "T2_*").Select(Function(s) IO.Path.GetFileName(s)).OrderBy(Function(s) s))
+        Process.Start("ln", "-s /dev/full " & m_sDir & "/T3_RT.bmp").WaitForExit()
+        AssertFullCardReleased(Drive(Sub(frm) Click(frm, "btnTenPrint"), "T3_", "OK").Last())
     End Sub
 
     <Fact>
     Sub ImageSavesUnderItsDefaultName()
         MakePrint(m_sSensor & "/finger.bmp", 80, 100)
-        Drive(Sub(frm) Click(frm, "btnImage"), "OK", "OK")
+        Dim oSeen = Drive(Sub(frm)
+                              Click(frm, "btnImage")
+                              Assert.False(InputPanelEnabled(frm))
+                              Click(frm, "btnImage")
+                              Click(frm, "btnImage")
+                          End Sub, "OK", "", "OK", "/dev/full", "OK", "OK")
+        AssertFullCardReleased(oSeen(4))
         Assert.Equal(IO.File.ReadAllBytes(m_sSensor & "/finger.bmp"), IO.File.ReadAllBytes(m_sDir & "/FPTestImage.bmp"))
     End Sub
 
