@@ -192,7 +192,7 @@ PROC_ERR:
         ''''''''''''''''''''''''''''''''''''''''''''''
         On Error GoTo PROC_ERR
 
-        Dim lRetVal As Boolean
+        Dim bRetVal As Boolean
         Dim yaImageData() As Byte
         Dim fImageFile As System.IO.FileStream
         Dim sFileName As String = m_sFileName & ".bmp"
@@ -206,10 +206,10 @@ PROC_ERR:
             .DisplayType = RENSAFENImportUI.clsImportUI.RENSAFENImportType.RENSAFENImportType_Image
             ' Display returns False when no image is taken. Nothing is saved then, and no message
             ' is shown.
-            lRetVal = .Display()
+            bRetVal = .Display()
         End With
 
-        If Not lRetVal Then
+        If Not bRetVal Then
             Exit Sub
         End If
 
@@ -329,7 +329,7 @@ PROC_ERR:
     End Sub
 
     Private Sub btnTenPrint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnTenPrint.Click
-        Dim lRetVal As Integer
+        Dim lFinger As Integer
         Dim yaImageData() As Byte
         Dim fImageFile As System.IO.FileStream
         Dim sFingerNumber As String
@@ -355,35 +355,35 @@ PROC_ERR:
 
         ' The counter selects finger codes in fixed order, 1 as RT through 10 as LL. Each code
         ' goes to the capture dialog and onto the file name.
-        For lRetVal = 1 To 10
-            If lRetVal = 1 Then
+        For lFinger = 1 To 10
+            If lFinger = 1 Then
                 sFingerNumber = "RT"
             End If
-            If lRetVal = 2 Then
+            If lFinger = 2 Then
                 sFingerNumber = "RI"
             End If
-            If lRetVal = 3 Then
+            If lFinger = 3 Then
                 sFingerNumber = "RM"
             End If
-            If lRetVal = 4 Then
+            If lFinger = 4 Then
                 sFingerNumber = "RR"
             End If
-            If lRetVal = 5 Then
+            If lFinger = 5 Then
                 sFingerNumber = "RL"
             End If
-            If lRetVal = 6 Then
+            If lFinger = 6 Then
                 sFingerNumber = "LT"
             End If
-            If lRetVal = 7 Then
+            If lFinger = 7 Then
                 sFingerNumber = "LI"
             End If
-            If lRetVal = 8 Then
+            If lFinger = 8 Then
                 sFingerNumber = "LM"
             End If
-            If lRetVal = 9 Then
+            If lFinger = 9 Then
                 sFingerNumber = "LR"
             End If
-            If lRetVal = 10 Then
+            If lFinger = 10 Then
                 sFingerNumber = "LL"
             End If
 
@@ -463,7 +463,7 @@ PROC_ERR:
         ''''''''''''''''''''''''''''''''''''''''''''''
         On Error GoTo PROC_ERR
 
-        Dim lRetVal As Boolean
+        Dim bRetVal As Boolean
         Dim yaImageData() As Byte
         Dim fImageFile As System.IO.FileStream
         Dim sFileName As String = m_sFileName & "Image.bmp"
@@ -477,10 +477,10 @@ PROC_ERR:
             ' This differs from Import only in display type, default file name and the Cancel
             ' message.
             .DisplayType = RENSAFENImportUI.clsImportUI.RENSAFENImportType.RENSAFENImportType_UniImport
-            lRetVal = .Display()
+            bRetVal = .Display()
         End With
 
-        If Not lRetVal Then
+        If Not bRetVal Then
             MsgBox("Cancelled.", MsgBoxStyle.OkOnly, Me.Text)
             Exit Sub
         End If
