@@ -517,27 +517,25 @@ PROC_ERR:
         ''''''''''''''''''''''''''''''''''''''''''''''''
         On Error GoTo PROC_ERR
 
-        Dim lConfigRetVal As Integer
+        Dim lRetVal As Integer
         Dim sDeviceId As String = ""
         Dim sDeviceInfo As String = ""
         Dim sDeviceName As String = ""
-        Dim sCompact As String = ""
 
         ' The id and the name must each return 0 before anything is shown. The first failure
         ' reports the device's error and stops.
-        lConfigRetVal = m_oDevice.GetDeviceId(sDeviceId)
-        If lConfigRetVal <> 0 Then
+        lRetVal = m_oDevice.GetDeviceId(sDeviceId)
+        If lRetVal <> 0 Then
             MsgBox(m_oDevice.LastError(), MsgBoxStyle.OkOnly, Me.Text)
             Exit Sub
         End If
-        lConfigRetVal = m_oDevice.GetDeviceName(sDeviceName)
-        If lConfigRetVal <> 0 Then
+        lRetVal = m_oDevice.GetDeviceName(sDeviceName)
+        If lRetVal <> 0 Then
             MsgBox(m_oDevice.LastError(), MsgBoxStyle.OkOnly, Me.Text)
             Exit Sub
         End If
         ' GetHardware returns its text directly, with no status to check.
-        sCompact = m_oDevice.GetHardware()
-        sDeviceInfo = "Hardware: " & sCompact
+        sDeviceInfo = "Hardware: " & m_oDevice.GetHardware()
 
         sDeviceInfo = sDeviceInfo & ControlChars.CrLf & "DeviceName: " & sDeviceName
         sDeviceInfo = sDeviceInfo & ControlChars.CrLf & "DeviceId: " & sDeviceId
