@@ -444,7 +444,7 @@ PROC_ERR:
         On Error GoTo PROC_ERR
 
         MsgBox("call DWPFP_MaxTemplateSize in DWPFP.dll")
-        ' The Declare binds at this first call, so a missing DLL.dll or export is reported by this
+        ' The Declare binds at this first call, so a missing DWPFP.dll or export is reported by this
         ' handler.
         lSize = DWPFP_MaxTemplateSize()
         MsgBox("lSize = " & lSize.ToString)
